@@ -242,9 +242,10 @@ Namespace Global.MicroFour.StrataFrame.Business
 		''' </summary>
 		Public Sub NewRow()
 			_Table.Rows.Add(_Table.NewRow())
+			_Index = Count - 1
 			_EditingState = BusinessEditingState.Adding
 			RaiseEvent SetDefaultValues()
-			MoveTo(Count - 1)
+			MoveTo(_Index)
 		End Sub
 
 		Public Sub Edit()
