@@ -82,6 +82,8 @@ Public Class WinEmpTests
 		Type("Textbox2", "ALLENE")
 		Click("Save")
 		Assert.Equal("7369 SMITH, 7499 ALLENE", Employees())
+		Assert.Equal("ALLENE", Box("Textbox2").Text)
+		Assert.True(Box("Textbox2").ReadOnly)
 	End Sub
 
 	<Fact()> _
