@@ -2,7 +2,6 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Threading
 Imports MicroFour.StrataFrame.Application
-Imports MicroFour.StrataFrame.Data
 Imports MicroFour.StrataFrame.UI
 Imports Xunit
 
