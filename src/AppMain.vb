@@ -47,8 +47,10 @@ Public NotInheritable Class AppMain
     ' below, since that read needs at least one source to be registered.
     Data.ConnectionManager.SetConnections()
 
-        'Set up debug file to export html
+#If DEBUG Then
+        'Set up debug file to export html, in debug builds only: it holds every command and its data
     Data.DataBasics.DataSources(0).SetDebugOn("c:\temp\mydebugfile.html", True)
+#End If
 
   End Sub
   Private Shared Sub ShowGateway(ByVal e As ShowGatewayEventArgs)
