@@ -6,7 +6,7 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Sets up the data sources as AppMain does, on the test database of App.config, and gives each test the same two employees.
+''' Sets up the data sources as AppMain does, on the test database of App.config, and gives each test the same two employees, in a freshly emptied table so that they are read back in the order that they were inserted.
 ''' </summary>
 Friend Module TestDatabase
 
@@ -21,7 +21,7 @@ Friend Module TestDatabase
 
 	Friend Sub SeedEmployees()
 		RunAppMainHandler("SetDataSources")
-		Query("DELETE FROM scott.emp; INSERT INTO scott.emp (empno, ename, job) VALUES (7369, 'SMITH', 'CLERK'), (7499, 'ALLEN', 'SALESMAN')")
+		Query("TRUNCATE scott.emp; INSERT INTO scott.emp (empno, ename, job) VALUES (7369, 'SMITH', 'CLERK'), (7499, 'ALLEN', 'SALESMAN')")
 	End Sub
 
 	''' <summary>
